@@ -40,7 +40,8 @@ Public Class InstallerTests
     End Function
 
     ' One shown winLIFE submenu in the menu bar with the seven entries, each a command for its copied program.
-    Private Sub AssertInstalled()
+    ' Returns the submenu's line.
+    Private Function AssertInstalled() As String()
         Dim lines = Entries()
         Dim submenu = Assert.Single(lines, Function(f) f(0) = "menu" AndAlso f(1) = "Menu Bar" AndAlso f(5) = "winLIFE")
         Assert.Equal("True", submenu(3))
@@ -50,7 +51,8 @@ Public Class InstallerTests
             Assert.Equal(ExePath & "winLIFE\" & program.Value, command(2))
             Assert.True(File.Exists(ExePath & "winLIFE/" & program.Value))
         Next
-    End Sub
+        Return submenu
+    End Function
 
     <Fact>
     Public Sub Start_OpensWindowUntilOkEndsProgram()
@@ -102,7 +104,6 @@ Public Class InstallerTests
         File.WriteAllLines(ExePath & "femap_menus.txt", {"menu" & vbTab & "Menu Bar" & vbTab & "3" & vbTab & "True" & vbTab & "False" & vbTab & "File",
                                                          "menu" & vbTab & "Menu Bar" & vbTab & "7" & vbTab & "False" & vbTab & "False" & vbTab & "winLIFE"})
         Laden().Dispose()
-        AssertInstalled()
-        Assert.Equal("7", Entries().Single(Function(f) f(0) = "menu" AndAlso f(5) = "winLIFE")(2))
+        Assert.Equal("7", AssertInstalled()(2))
     End Sub
 End Class
