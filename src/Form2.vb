@@ -55,7 +55,7 @@ Public Class Form2
     ''' <summary>
     ''' End stops the whole process, not only this form.
     ''' </summary>
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles cmdfertigOK.Click
+    Private Sub cmdfertigOK_Click(sender As System.Object, e As System.EventArgs) Handles cmdfertigOK.Click
         End
     End Sub
 End Class
