@@ -8,19 +8,17 @@ Public Class Makros_in_FEMAP_einbinden
     ''Fügt die Einträge in Femap ein.
     Public Sub Einbinden(ByVal femap As Object, ByVal pfad As String)
 
-        Dim lock, index, Anzahl_Eintraege, count2, iRet As Integer
+        Dim lock, Anzahl_Eintraege, count2, iRet As Integer
         Dim CommIDs() As Integer = Nothing
         Dim Exists() As Boolean = Nothing, User_Commands() As Boolean = Nothing, Titles() As String = Nothing
         Dim subMenuID As Integer = -1, winLIFEexist As Boolean = Nothing
-        Dim i As Integer
         Dim removeSMID As Integer
 
         ' FEMAP stays locked until feAppUnLock at the end, so every path through this method must
         ' reach that call.
         lock = femap.feAppLock
 
-        Dim info As New DirectoryInfo(".")
-        Dim subdir As DirectoryInfo = Directory.CreateDirectory(pfad)
+        Directory.CreateDirectory(pfad)
 
 
         Dim pfad_meins As String
